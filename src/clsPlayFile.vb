@@ -41,9 +41,6 @@ Public Class clsPlayFile
                     End If
                     logLine += vbCrLf
 
-                    ProcessLogRow(logLine, outPort)
-
-
                     ' Waits for the timer started after the previous line, so lines go out at
                     ' least one interval apart; the first line is sent at once because the
                     ' constructor sets timerElapsed to True.
@@ -52,6 +49,8 @@ Public Class clsPlayFile
                         ' during the wait.
                         Application.DoEvents()
                     End While
+
+                    ProcessLogRow(logLine, outPort)
 
                     iterator += 1
 
