@@ -4,5 +4,5 @@
 # mono to preload. `cat /tmp/nmea-device` shows what the device receives.
 cd "$(dirname "$0")"
 [ -f ptyshim.so ] || gcc -shared -fPIC -o ptyshim.so ptyshim.c -ldl
-socat pty,raw,echo=0,link=/tmp/nmea-port pty,raw,echo=0,link=/tmp/nmea-device &
+pgrep -f link=/tmp/nmea-port >/dev/null || socat pty,raw,echo=0,link=/tmp/nmea-port pty,raw,echo=0,link=/tmp/nmea-device &
 sleep 1
