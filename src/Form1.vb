@@ -31,7 +31,11 @@ Public Class Form1
         ' A clsPlayFile serves one Run, so each Start makes a new one.
         playFile = New clsPlayFile
         btnStart.Enabled = False
-        playFile.Run(txtFilePath.Text, outPort)
+        Try
+            playFile.Run(txtFilePath.Text, outPort)
+        Catch ex As Exception
+            WriteToTrace(ex.Message & vbCrLf, Color.Red)
+        End Try
         outPort.Close()
         btnStart.Enabled = True
     End Sub

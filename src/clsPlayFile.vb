@@ -65,13 +65,13 @@ Public Class clsPlayFile
                     End If
                 End While
             Catch ex As Exception
-
+                Throw
             Finally
                 logFile.Close()
                 logTimer.Stop()
             End Try
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -81,7 +81,7 @@ Public Class clsPlayFile
     End Sub
 
     Private Sub ProcessLogRow(ByVal logLine As String, ByVal outPort As SerialPort)
-        ' If no form with this name is open, Invoke throws, and Run's catch ends playback.
+        ' If no form with this name is open, Invoke throws, and Run ends playback and passes the error on.
         Dim flrControl As Form1 = CType(My.Application.OpenForms("formFileReader"), Form1)
         flrControl.Invoke(New WriteTraceHandler(AddressOf flrControl.WriteToTrace), New Object() {logLine, Color.Black})
         cSendSentence(outPort, logLine, False)
