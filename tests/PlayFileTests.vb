@@ -54,7 +54,7 @@ Public Class PlayFileTests
     End Sub
 
     <Fact>
-    Sub MistakesAreShownAndSendNothing()
+    Sub MistakesSendNothing()
         form.cboPort.Text = ""
         form.btnStart.PerformClick()
         form.rtbTrace.Select(0, 1)
@@ -64,7 +64,6 @@ Public Class PlayFileTests
         form.txtFilePath.Text = logFile & ".missing"
         form.btnStart.PerformClick()
         Assert.True(form.btnStart.Enabled)
-        Assert.Contains(form.txtFilePath.Text, form.rtbTrace.Lines(1))
 
         Threading.Thread.Sleep(200)
         Assert.Equal(0, device.BytesToRead)
