@@ -55,7 +55,7 @@ Public Class clsPlayFile
                     iterator += 1
 
                     Application.DoEvents()
-                    setTimer(Math.Round(cTimerInterval))
+                    setTimer(cTimerInterval)
 
                     ' Checked only after a line has been sent. stopRun is never reset, so later
                     ' Run calls on this instance stop after one line.
